@@ -202,16 +202,6 @@ Module allgemein 'syrora.DBmysql.allgemein
                 Next
             Next
             rdrAccess.Close()
-            accesComm = New OleDbCommand
-            With accesComm
-                .Connection = AccessDBConnection
-                .CommandType = CommandType.Text
-                ' Rows from earlier imports are tagged Bereich = 'MySQL' and are removed first.
-                ' Rows from other sources stay.
-                .CommandText = "DELETE FROM Adresse where Bereich = 'MySQL'"
-            End With
-            rdrAccess = accesComm.ExecuteReader()
-            rdrAccess.Close()
             ' define access command to insert data into the access table
             Dim wert As String
             Dim wert1 As String
@@ -223,6 +213,16 @@ Module allgemein 'syrora.DBmysql.allgemein
             mysqlAdapt.SelectCommand = mysqlComm
             ' Create a versatile datatable
             mysqlAdapt.Fill(mysqldb)
+            accesComm = New OleDbCommand
+            With accesComm
+                .Connection = AccessDBConnection
+                .CommandType = CommandType.Text
+                ' Rows from earlier imports are tagged Bereich = 'MySQL' and are removed once the
+                ' MySQL rows are read, so a failed query keeps them. Rows from other sources stay.
+                .CommandText = "DELETE FROM Adresse where Bereich = 'MySQL'"
+            End With
+            rdrAccess = accesComm.ExecuteReader()
+            rdrAccess.Close()
             ' Null cells are replaced by "" so that every mapped value goes into Access as a
             ' string.
             For zz As Integer = 0 To mysqldb.Columns.Count - 1
@@ -251,8 +251,7 @@ Module allgemein 'syrora.DBmysql.allgemein
             Dim ri As Integer = 0
             _WriteRead.txt_WriteAll(importtxt, "  Einlesen Start:" + New String(" ", 47 - Len("Einlesen Start")) + Date.Now.ToString("HH:mm:ss") + vbCrLf, True, False)
             For z = 0 To mysqldb.Rows.Count - 1
-                ' A row that fails to insert is skipped without a log entry and is not counted in
-                ' ri.
+                ' A row that fails to insert is logged, skipped and not counted in ri.
                 Try
                     accesComm = New OleDbCommand()
                     With accesComm
@@ -272,6 +271,7 @@ Module allgemein 'syrora.DBmysql.allgemein
                     iniAllg.WertSchreiben("Einstellungen", "AdressenEinlesen", "MySQL einlesen" & " (" & z + 1 & "/" & mysqldb.Rows.Count & ")")
                     ri = ri + 1
                 Catch ex As Exception
+                    _WriteRead.txt_WriteAll(importtxt, "  ERROR Zeile " & z + 1 & ": " & ex.Message & vbCrLf, True, False)
                 End Try
             Next
             ' ri counts only successful inserts, so a value below the row count means rows were
