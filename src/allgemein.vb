@@ -36,13 +36,13 @@ Module allgemein 'syrora.DBmysql.allgemein
                 ' does not keep a stale progress value.
                 iniAllg.WertSchreiben("Einstellungen", "AdressenEinlesen", "refresh")
                 MsgBox("Temporärer Pfad ist nicht definiert!" & vbCr & vbCr _
-                & "Einlesen von Adressen wird beendet!", 64 + 0, "Hinweis")
+                & "Einlesen von Adressen wird beendet!", MsgBoxStyle.Information, "Hinweis")
                 End
             End If
             If IO.File.Exists(tmppfad + "\Adresse.mdb") = False Then
                 iniAllg.WertSchreiben("Einstellungen", "AdressenEinlesen", "refresh")
                 MsgBox("Datenbank nicht vorhanden!" & vbCr & vbCr _
-                & tmppfad + "\Adresse.mdb", 64 + 0, "Hinweis")
+                & tmppfad + "\Adresse.mdb", MsgBoxStyle.Information, "Hinweis")
                 End
             End If
             importtxt = tmppfad & "\DBimport.txt"
