@@ -14,8 +14,7 @@ Public Class Form1
             ' `a``b`.
             Dim sqlSelectAll As String = "select * from `" & T5.Text.Trim.Replace("`", "``") & "`"
             Try
-                Dim command As New MySqlCommand
-                command = New MySqlCommand(sqlSelectAll, MySqlCon)
+                Dim command As New MySqlCommand(sqlSelectAll, MySqlCon)
                 dataAdapter.SelectCommand = command
                 dataAdapter.Fill(DT)
                 MsgBox("Table contains " & vbCrLf & "Rows: " & vbTab & DT.Rows.Count & vbCrLf & "Cols: " & vbTab & DT.Columns.Count)

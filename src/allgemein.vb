@@ -68,7 +68,6 @@ Module allgemein 'syrora.DBmysql.allgemein
             Dim ATabelle As String = Trim(INIansiDirect.DirectRead(DBIni, "MySQL", "ATabelle", "", 1024))
             _WriteRead.txt_WriteAll(importtxt, "  DBTabelle" + New String(" ", 48 - Len("DBTabelle")) + ATabelle + vbCrLf, True, False)
             ' open the connections to both the MySQL and Access databases
-            AccessDBConnection = New OleDbConnection
             With AccessDBConnection
                 .ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" _
                 & tmppfad + "\Adresse.mdb"
@@ -83,7 +82,6 @@ Module allgemein 'syrora.DBmysql.allgemein
             Dim MySqlCommText As String = ""
             Dim AccessCommText As String = ""
             Dim AField As String
-            Dim AValue As String
             ' Each mapping appends the MySQL column and its Access column at the same position, so
             ' aField2(b) always pairs with aField1(b). An empty INI value skips both.
             AField = Trim(INIansiDirect.DirectRead(DBIni, "MySQL", "FID", "", 1024))
@@ -205,7 +203,7 @@ Module allgemein 'syrora.DBmysql.allgemein
             ' define access command to insert data into the access table
             Dim wert As String
             Dim wert1 As String
-            Dim mysqlComm As New MySqlCommand
+            Dim mysqlComm As MySqlCommand
             Dim mysqlAdapt As New MySqlDataAdapter
             Dim mysqldb As DataTable = New DataTable()
             ' Open table in the MySQL database and add it to a standard .NET dataadapter
