@@ -83,7 +83,7 @@ Module allgemein 'syrora.DBmysql.allgemein
             Dim AccessCommText As String = ""
             Dim AField As String
             ' Each mapping appends the MySQL column and its Access column at the same position, so
-            ' aField2(b) always pairs with aField1(b). An empty INI value skips both.
+            ' aFieldMySql(b) always pairs with aFieldAccess(b). An empty INI value skips both.
             AField = Trim(INIansiDirect.DirectRead(DBIni, "MySQL", "FID", "", 1024))
             _WriteRead.txt_WriteAll(importtxt, "   DBFeld: FID" + New String(" ", 39 - Len("FID")) + AField + vbCrLf, True, False)
             If AField <> "" Then
@@ -177,12 +177,12 @@ Module allgemein 'syrora.DBmysql.allgemein
             MySqlCommText = Right(MySqlCommText, Len(MySqlCommText) - 1)
             AccessCommText = Right(AccessCommText, Len(AccessCommText) - 1)
             ' A mapping value that contains a comma would add extra entries here and shift the
-            ' pairing with aField1.
-            Dim aField2() As String = Split(MySqlCommText, ",")
-            Dim aField1() As String = Split(AccessCommText, ",")
+            ' pairing with aFieldAccess.
+            Dim aFieldMySql() As String = Split(MySqlCommText, ",")
+            Dim aFieldAccess() As String = Split(AccessCommText, ",")
             ' cLen stays 0 for any Access column not found in the schema, and Left(..., 0) then
             ' inserts an empty string.
-            Dim cLen(aField1.Length - 1) As Integer
+            Dim cLen(aFieldAccess.Length - 1) As Integer
             With accesComm
                 .Connection = AccessDBConnection
                 .CommandType = CommandType.Text
@@ -192,8 +192,8 @@ Module allgemein 'syrora.DBmysql.allgemein
             Dim rdrAccess As OleDbDataReader = accesComm.ExecuteReader()
             Dim dtbschema As DataTable = rdrAccess.GetSchemaTable
             For Each rowmax As DataRow In dtbschema.Rows
-                For s = 0 To UBound(aField1)
-                    If rowmax("ColumnName").ToString = aField1(s) Then
+                For s = 0 To UBound(aFieldAccess)
+                    If rowmax("ColumnName").ToString = aFieldAccess(s) Then
                         cLen(s) = rowmax("ColumnSize")
                         Exit For
                     End If
@@ -232,16 +232,16 @@ Module allgemein 'syrora.DBmysql.allgemein
 
             ' With ID and Firma mapped this builds "INSERT INTO Adresse ([ID],[Firma],[Bereich])
             ' VALUES (@ID,@Firma,@Bereich)". OLE DB binds parameters by position, so they must be
-            ' added in aField1 order.
+            ' added in aFieldAccess order.
             wert = "INSERT INTO Adresse ("
             wert1 = ""
-            For s = 0 To UBound(aField1)
+            For s = 0 To UBound(aFieldAccess)
                 If s = 0 Then
-                    wert = wert & "[" & aField1(s) & "]"
-                    wert1 = "@" & aField1(s)
+                    wert = wert & "[" & aFieldAccess(s) & "]"
+                    wert1 = "@" & aFieldAccess(s)
                 Else
-                    wert = wert & ",[" & aField1(s) & "]"
-                    wert1 = wert1 & ",@" & aField1(s)
+                    wert = wert & ",[" & aFieldAccess(s) & "]"
+                    wert1 = wert1 & ",@" & aFieldAccess(s)
                 End If
             Next
             ' The Bereich tag lets the next run's DELETE find these rows.
@@ -256,10 +256,10 @@ Module allgemein 'syrora.DBmysql.allgemein
                         .Connection = AccessDBConnection
                         .CommandType = CommandType.Text
                         .CommandText = wert
-                        For b = 0 To UBound(aField1)
+                        For b = 0 To UBound(aFieldAccess)
                             ' The value is cut to the column size, then trimmed. With size 5,
                             ' "Meier GmbH" becomes "Meier".
-                            .Parameters.AddWithValue("@" & aField1(b), Left(mysqldb.Rows(z)(aField2(b)).ToString(), cLen(b)).Trim)
+                            .Parameters.AddWithValue("@" & aFieldAccess(b), Left(mysqldb.Rows(z)(aFieldMySql(b)).ToString(), cLen(b)).Trim)
                         Next
                         .Parameters.AddWithValue("@Bereich", "MySQL")
                         .ExecuteNonQuery()
